@@ -491,14 +491,15 @@ Public Class OBJAccordion
 
     ''' <summary>
     ''' Example: page index.html and object acc1 with suffix hover give &lt;page
-    ''' folder&gt;\images\index_acc1hover.png. The images folder is created if absent.
+    ''' folder&gt;\images\index_acc1hover.png, joined with the system's separator. The images
+    ''' folder is created if absent.
     ''' </summary>
     Public Function ExportCreateFilename(suffix As String) As String
         Dim htmlfilename As String = ""
         m_kernel.GetCurrentHTMLName(htmlfilename)
         Dim fileinfo As IO.FileInfo = New IO.FileInfo(htmlfilename)
-        System.IO.Directory.CreateDirectory(fileinfo.DirectoryName + "\images")
-        Return fileinfo.DirectoryName & "\images\" & fileinfo.Name.Substring(0, (fileinfo.Name.Length - fileinfo.Extension.Length)) & "_" & m_objectwrp.objectname & suffix & ".png"
+        System.IO.Directory.CreateDirectory(IO.Path.Combine(fileinfo.DirectoryName, "images"))
+        Return IO.Path.Combine(fileinfo.DirectoryName, "images", fileinfo.Name.Substring(0, (fileinfo.Name.Length - fileinfo.Extension.Length)) & "_" & m_objectwrp.objectname & suffix & ".png")
     End Function
 
     Public Function Export2DImageToFile(action As String, suffix As String) As String
@@ -880,22 +881,22 @@ Public Class OBJAccordion
     Protected Overrides Sub ApplyPropertyBagToObject(ByRef jsonDataContent As JsonData)
         MyBase.ApplyPropertyBagToObject(jsonDataContent)
         Try
-            If jsonDataContent.Contains("BackgroundColor1p") Then
+            If jsonDataContent.ContainsKey("BackgroundColor1p") Then
                 m_accSettings(1) = jsonDataContent("BackgroundColor1p")
             End If
-            If jsonDataContent.Contains("BackgroundColor2p") Then
+            If jsonDataContent.ContainsKey("BackgroundColor2p") Then
                 m_accSettings(2) = jsonDataContent("BackgroundColor2p")
             End If
-            If jsonDataContent.Contains("BackgroundColor1a") Then
+            If jsonDataContent.ContainsKey("BackgroundColor1a") Then
                 m_accSettings(3) = jsonDataContent("BackgroundColor1a")
             End If
-            If jsonDataContent.Contains("BackgroundColor2a") Then
+            If jsonDataContent.ContainsKey("BackgroundColor2a") Then
                 m_accSettings(4) = jsonDataContent("BackgroundColor2a")
             End If
-            If jsonDataContent.Contains("BackgroundColor1h") Then
+            If jsonDataContent.ContainsKey("BackgroundColor1h") Then
                 m_accSettings(5) = jsonDataContent("BackgroundColor1h")
             End If
-            If jsonDataContent.Contains("BackgroundColor2h") Then
+            If jsonDataContent.ContainsKey("BackgroundColor2h") Then
                 m_accSettings(6) = jsonDataContent("BackgroundColor2h")
             End If
         Catch

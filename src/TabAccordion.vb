@@ -66,6 +66,26 @@ Partial Public Class TabAccordion
 
 #End Region 'Public Variables
 
+    Public Sub New(ByVal objmanage As OBJAccordion, ByVal obj As CLMObject)
+        InitializeComponent()
+        m_objAccordion = objmanage
+        m_objwrp = obj
+    End Sub
+
+    ''' <summary>
+    ''' Fills the panel from the accordion and its wrapper; the handlers act only once it has run.
+    ''' </summary>
+    Public Sub Init()
+        m_objwrp.GetKernel(m_kernel)
+        m_kernelmanage = New CKernelManage()
+        m_ResMan = New ResourceManager("LMAccordion.strings", GetType(TabAccordion).Assembly)
+        m_titles = m_objAccordion.m_titles
+        Clf = m_objAccordion.m_clf
+        Dim lf As LOGFONT = New LOGFONT
+        FillAccordion(lf, m_objAccordion.m_accSettings)
+        m_blnInitDone = True
+    End Sub
+
     Public Sub Reset(ByVal objmanage As OBJAccordion, ByVal obj As CLMObject)
         ' The flag is cleared before Init, so control values set during loading do not push undo
         ' entries or rewrite the accordion.
@@ -211,7 +231,7 @@ Partial Public Class TabAccordion
         ' A screen device context from GetDC must be released with the same window handle, here 0,
         ' after the single query.
         hDC = CType(GetDC(0), IntPtr)
-        LogPixelsY = GetDeviceCaps(hDC, LOGPIXELSY)
+        LogPixelsY = GetDeviceCaps(hDC, TabAccordion.LOGPIXELSY)
         ReleaseDC(0, hDC)
 
         ' Converts points to a negative LOGFONT height, which GDI reads as character height rather
@@ -241,7 +261,7 @@ Partial Public Class TabAccordion
         Dim hDC As IntPtr
         Dim LogPixelsY As Integer
         hDC = CType(GetDC(0), IntPtr)
-        LogPixelsY = GetDeviceCaps(hDC, LOGPIXELSY)
+        LogPixelsY = GetDeviceCaps(hDC, TabAccordion.LOGPIXELSY)
         ReleaseDC(0, hDC)
 
         ' This is the inverse of FillLogfontStruct: -(-16 * 72 / 96) = 12 pt. A fraction such as
@@ -306,7 +326,7 @@ Partial Public Class TabAccordion
         Dim hDC As IntPtr
         Dim LogPixelsY As Integer
         hDC = CType(GetDC(0), IntPtr)
-        LogPixelsY = GetDeviceCaps(hDC, LOGPIXELSY)
+        LogPixelsY = GetDeviceCaps(hDC, TabAccordion.LOGPIXELSY)
         ReleaseDC(0, hDC)
 
         ' ChooseFontStr has updated Clf, so the point size is recomputed from its height, for
