@@ -275,7 +275,7 @@ Public Class OBJAccordion
                     m_code &= str & vbCrLf
                 End If
             End While
-            m_code = m_code.Substring(0, m_code.Length - 1)
+            m_code = m_code.Substring(0, m_code.Length - vbCrLf.Length)
             m_bmpDraw = Nothing
             CalculateDraw()
             ' Save always writes the JSON line after the closing tag, but pages older than this

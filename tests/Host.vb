@@ -25,4 +25,27 @@ Public Class Host
     Public Function Canvas(name As String) As LMCanvas.OBJCanvas
         Return Kernel.GetObject(name).Manage
     End Function
+
+    ''' <summary>The accordion drawn at the origin of a 400 x 400 white bitmap.</summary>
+    Public Function Drawing() As Bitmap
+        Dim bmp As New Bitmap(400, 400)
+        Using g As Graphics = Graphics.FromImage(bmp)
+            g.Clear(Color.White)
+            Acc.Draw(g, 0, 0, Wrp.w, Wrp.h)
+        End Using
+        Return bmp
+    End Function
+
+    ''' <summary>A new folder for the page files of one test.</summary>
+    Public Shared Function Folder() As String
+        Dim path As String = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString())
+        Directory.CreateDirectory(path)
+        Return path
+    End Function
+
+    Public Shared Function Reader(ParamArray lines As String()) As KernFileIO.KernFileIO
+        Dim file As String = Path.Combine(Folder(), "block.txt")
+        IO.File.WriteAllLines(file, lines)
+        Return New KernFileIO.KernFileIO(file, False)
+    End Function
 End Class
