@@ -120,7 +120,7 @@ Namespace LMHypKernelWrp10
         ''' <summary>Palette names and #RRGGBB; opacity 0..1 (0 for an unknown colour), a is 0..255.</summary>
         Public Sub FindColorInPalette(name As String, ByRef opacity As Double, ByRef r As Integer, ByRef g As Integer, ByRef b As Integer, ByRef a As Integer)
             Dim col As Color = Color.Transparent
-            If Not Palette.TryGetValue(name, col) AndAlso name IsNot Nothing AndAlso name.StartsWith("#") Then
+            If Not Palette.TryGetValue(name, col) AndAlso name IsNot Nothing AndAlso Text.RegularExpressions.Regex.IsMatch(name, "^#[0-9A-Fa-f]{6}$") Then
                 col = ColorTranslator.FromHtml(name)
             End If
             r = col.R
