@@ -12,7 +12,7 @@ Namespace LMHypKernelWrp10
         Public Shared ReadOnly Palette As New Dictionary(Of String, Color)(StringComparer.OrdinalIgnoreCase) From {
             {"GlobalColor1", Color.FromArgb(&H33, &H66, &H99)}, {"GlobalColor2", Color.FromArgb(&H99, &HCC, &HFF)},
             {"GlobalSelect", Color.FromArgb(&HFF, &H99, &H33)}, {"GlobalRollover", Color.FromArgb(&HFF, &HCC, &H66)},
-            {"GlobalText", Color.Black}, {"GlobalBack", Color.White}}
+            {"GlobalBack", Color.White}}
 
         Public Objects As New List(Of CLMObject)
         Public ActiveParent As String = ""
