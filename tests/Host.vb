@@ -28,10 +28,14 @@ Public Class Host
 
     ''' <summary>The accordion drawn at the origin of a 400 x 400 white bitmap.</summary>
     Public Function Drawing() As Bitmap
+        Return Drawing(Acc, Wrp)
+    End Function
+
+    Public Shared Function Drawing(acc As OBJAccordion, wrp As CLMObject) As Bitmap
         Dim bmp As New Bitmap(400, 400)
         Using g As Graphics = Graphics.FromImage(bmp)
             g.Clear(Color.White)
-            Acc.Draw(g, 0, 0, Wrp.w, Wrp.h)
+            acc.Draw(g, 0, 0, wrp.w, wrp.h)
         End Using
         Return bmp
     End Function

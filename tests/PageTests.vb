@@ -36,12 +36,7 @@ Public Class PageTests
         Assert.Equal("Part 1", CType(opened.GetObject(names(1)).Manage, LMCanvas.OBJCanvas).m_Title)
         Assert.Equal("#00FF00", CType(opened.GetObject(names(1)).Manage, LMCanvas.OBJCanvas).m_BackgroundColor1)
         Assert.Equal(names(0), acc.getSelectedTabName())
-        Dim drawn As New Bitmap(400, 400)
-        Using g As Graphics = Graphics.FromImage(drawn)
-            g.Clear(Color.White)
-            acc.Draw(g, 0, 0, opened.GetObject(names(0)).Parent.w, opened.GetObject(names(0)).Parent.h)
-        End Using
-        Assert.Equal(Pixels(before), Pixels(drawn))
+        Assert.Equal(Pixels(before), Pixels(Host.Drawing(acc, opened.GetObject(h.Wrp.objectname))))
     End Sub
 
     <Fact>
