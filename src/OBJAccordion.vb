@@ -102,6 +102,7 @@ Public Class OBJAccordion
 
         inActivate = False
 
+        m_kernel.SetEditVisibleStateToObject(m_ListNewAcc(1), 0)
         selectTab(m_ListNewAcc(1))
 
         m_kernel.RaiseEventObjectMoved(-1)

@@ -65,6 +65,7 @@ Public Class PageTests
             Assert.Equal({0, 0, canvas.w, canvas.h}, {frame.x, frame.y, frame.w, frame.h})
         Next
         Assert.Equal(names(0), acc.getSelectedTabName())
+        Assert.Equal({True, False}, names.Select(Function(n) kernel.GetObject(n).IsEditVisible()).ToArray())
     End Sub
 
     <Fact>
