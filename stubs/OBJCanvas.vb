@@ -34,10 +34,11 @@ Namespace LMCanvas
 
         ''' <summary>The background as a CSS declaration, a gradient for styles above 0.</summary>
         Public Function GetBackgroundColor() As String
-            Dim css As String = "background-color:" & CssColor(PaletteColor(m_BackgroundColor1)) & ";"
+            Dim back As String = CssColor(PaletteColor(m_BackgroundColor1))
+            Dim css As String = "background-color:" & back & ";"
             If m_GradientStyle > 0 Then
                 Dim direction As String() = {"", "to right", "to bottom", "to bottom right", "to top right"}
-                css &= "background-image:linear-gradient(" & direction(m_GradientStyle) & "," & CssColor(PaletteColor(m_BackgroundColor1)) & "," & CssColor(PaletteColor(m_BackgroundColor2)) & ");"
+                css &= "background-image:linear-gradient(" & direction(m_GradientStyle) & "," & back & "," & CssColor(PaletteColor(m_BackgroundColor2)) & ");"
             End If
             Return css
         End Function
