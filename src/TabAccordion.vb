@@ -390,10 +390,10 @@ Partial Public Class TabAccordion
         If Not m_blnInitDone Then
             Return
         End If
-        m_kernel.UndoPropertyMarkBegin()
         If sectionLBox.SelectedIndex = 0 Then
             Return
         End If
+        m_kernel.UndoPropertyMarkBegin()
         ' The title is moved in step with ZorderUP to keep m_titles aligned with the child order.
         ' For example, [A,B,C] with index 2 moved up gives [A,C,B].
         Dim currentsecId As Integer = m_objAccordion.getSelectedTabIndex()
@@ -413,10 +413,10 @@ Partial Public Class TabAccordion
         If Not m_blnInitDone Then
             Return
         End If
-        m_kernel.UndoPropertyMarkBegin()
         If sectionLBox.SelectedIndex = (sectionLBox.Items.Count - 1) Then
             Return
         End If
+        m_kernel.UndoPropertyMarkBegin()
         ' Mirrors the move up: for example, [A,B,C] with index 0 moved down gives [B,A,C].
         Dim currentsecId As Integer = m_objAccordion.getSelectedTabIndex()
         Dim title As String = CStr(m_titles(currentsecId))

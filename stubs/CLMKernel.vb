@@ -172,14 +172,17 @@ Namespace LMHypKernelWrp10
             RaiseEvent Changed()
         End Sub
 
-        ' The stand-in keeps no undo history.
+        ' The stand-in keeps no undo history, only how many property marks are begun and not ended.
+        Public UndoMarkDepth As Integer
         Public Sub UndoStop()
         End Sub
         Public Sub UndoStart()
         End Sub
         Public Sub UndoPropertyMarkBegin()
+            UndoMarkDepth += 1
         End Sub
         Public Sub UndoPropertyMarkEnd()
+            UndoMarkDepth -= 1
         End Sub
         Public Sub PushUndoModifyObject(obj As CLMObject)
         End Sub

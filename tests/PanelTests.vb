@@ -134,6 +134,13 @@ Public Class PanelTests
         Assert.Equal({names(2), names(0), names(1)}, h.Sections())
         Assert.Equal({"Section 3", "Section 1", "Section 2"}, h.Acc.m_titles.ToArray())
         Assert.Equal(h.Sections().Select(Function(n) h.Canvas(n).m_Title), h.Acc.m_titles.Cast(Of String)())
+        ' Up on the first and down on the last section change nothing and leave no undo mark open.
+        Find(Of ListBox)("sectionLBox").SelectedIndex = 0
+        Click("orderupBut")
+        Find(Of ListBox)("sectionLBox").SelectedIndex = 2
+        Click("orderdownBut")
+        Assert.Equal({names(2), names(0), names(1)}, h.Sections())
+        Assert.Equal(0, h.Kernel.UndoMarkDepth)
     End Sub
 
     <Fact>
