@@ -607,18 +607,18 @@ Public Class OBJAccordion
     End Sub
 
     ''' <summary>
-    ''' Assignment shares the source's ArrayList, settings array and font object rather than
-    ''' duplicating them; parseCode later replaces m_titles with a new list.
+    ''' The titles, settings and font are duplicated, so changing the copy leaves the source as it is.
     ''' </summary>
     Public Overrides Sub CopyFrom(obj As CLMManageObject)
 
         Dim acc As OBJAccordion = obj
         m_code = acc.m_code
-        m_titles = acc.m_titles
-        m_accSettings = acc.m_accSettings
+        m_titles = acc.m_titles.Clone()
+        m_accSettings = acc.m_accSettings.Clone()
         m_height = acc.m_height
         m_width = acc.m_width
-        m_clf = acc.m_clf
+        m_clf = New CLogFont(acc.m_clf.lfFaceName, acc.m_clf.lfHeight, acc.m_clf.lfWeight)
+        m_clf.col = acc.m_clf.col
         m_tSize = acc.m_tSize
 
     End Sub

@@ -110,9 +110,16 @@ Public Class AccordionTests
         copy.CopyFrom(h.Acc)
         Assert.Equal(h.Acc.m_code, copy.m_code)
         Assert.Equal({"First", "Section 2", "Section 3"}, copy.m_titles.ToArray())
-        Assert.Same(h.Acc.m_accSettings, copy.m_accSettings)
+        Assert.Equal(h.Acc.m_accSettings, copy.m_accSettings)
         Assert.Equal({50, 150, 12}, {copy.m_height, copy.m_width, copy.m_tSize})
-        Assert.Same(h.Acc.m_clf, copy.m_clf)
+        Assert.Equal(h.Acc.m_clf.CreateFont(), copy.m_clf.CreateFont())
+        ' Changing the copy's title, header colour and font colour leaves the source as it was.
+        copy.m_titles(0) = "Copy"
+        copy.ApplyPropertyBag("{""BackgroundColor1p"":""#111111""}")
+        copy.m_clf.col = Color.Red
+        Assert.Equal("First", h.Acc.m_titles(0))
+        Assert.Equal("GlobalColor1", h.Acc.m_accSettings(1))
+        Assert.Equal("#000000", h.Acc.m_clf.fontcolorStr)
     End Sub
 
     <Fact>
