@@ -59,6 +59,8 @@ Public Class OBJAccordion
             Dim can As CLMObject
             m_kernel.GetObjectFromName(lpszobjectname, can)
             If can Is Nothing Then
+                inActivate = False
+                m_kernel.UndoStart()
                 Return False
             End If
             m_ListNewAcc.Add(lpszobjectname,,,)
@@ -78,6 +80,8 @@ Public Class OBJAccordion
             Dim frm As OBJIFrame = ifrm.GetManageObjectFromName(m_kernel, lpszobjectname)
 
             If frm Is Nothing Then
+                inActivate = False
+                m_kernel.UndoStart()
                 Return False
             End If
             frm.m_src = con
@@ -315,6 +319,7 @@ Public Class OBJAccordion
                 neededWidth = temp
             End If
         Next
+        fnt.Dispose()
         ' Keeps the width at least the widest title plus 30, which covers the 25-pixel text indent
         ' used in Draw. Example: a 90-pixel title gives 120.
         If m_width < neededWidth + 30 Then
@@ -388,6 +393,7 @@ Public Class OBJAccordion
 
         added = 0
         For i = 1 To count
+            gr.Dispose()
             gr = New Drawing2D.GraphicsPath()
             AddRoundRect(gr, xi + 1, yi + added + 1, wi - 3, tabHeight, r2)
 
@@ -401,6 +407,7 @@ Public Class OBJAccordion
             added = added + 1 + tabHeight
         Next
 
+        gr.Dispose()
         gr = New Drawing2D.GraphicsPath()
         AddRoundRect(gr, xi, yi + added, wi - 2, m_height + 2, r2)
         graf.DrawPath(p, gr)
@@ -417,6 +424,10 @@ Public Class OBJAccordion
         Next
 
         gr.Dispose()
+        fnt.Dispose()
+        p.Dispose()
+        bg?.Dispose()
+        br?.Dispose()
 
     End Sub
     Public Overrides Sub DrawThumbnail(graf As Graphics, wi As Integer, hi As Integer)
@@ -486,6 +497,9 @@ Public Class OBJAccordion
         End If
 
         bmp.Save(fileN, Imaging.ImageFormat.Png)
+        br?.Dispose()
+        gr.Dispose()
+        bmp.Dispose()
 
         Return fileN
     End Function
@@ -512,7 +526,7 @@ Public Class OBJAccordion
         m_kernel.FindColorInPalette(action, fillA, r, g, b, al)
         a = fillA * 255
         transp = False
-        If (fillA < 255) Then
+        If (a < 255) Then
             transp = True
         End If
 
