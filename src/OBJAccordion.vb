@@ -47,14 +47,14 @@ Public Class OBJAccordion
         If m_ListLoadOldAcc.Count = 0 Then Return False
         If inActivate Then Return False
         inActivate = True
-        Dim m_ListNewAcc As New Collection()
+        Dim newSectionNames As New Collection()
         Dim counter As Integer
-        Dim colAccNew As New Collection()
+        Dim newCanvases As New Collection()
         m_kernel.UndoStop()
         Dim lpszobjectname As String
         ' First pass: all canvases are created and parented before ReGenerate, so that the
         ' canvases are already laid out when the iframes below copy their size.
-        For Each con In m_ListLoadOldAcc
+        For Each pagePath In m_ListLoadOldAcc
             lpszobjectname = m_kernel.AddObjectNoDlgDim0("LMCanvas")
             Dim can As CLMObject
             m_kernel.GetObjectFromName(lpszobjectname, can)
@@ -63,40 +63,40 @@ Public Class OBJAccordion
                 m_kernel.UndoStart()
                 Return False
             End If
-            m_ListNewAcc.Add(lpszobjectname,,,)
+            newSectionNames.Add(lpszobjectname)
             m_objectwrp.AddChild(lpszobjectname)
             can.Lock = True
-            colAccNew.Add(can,,,)
+            newCanvases.Add(can)
         Next
         BuildM_Code()
         ReGenerate()
 
         'Load the html file in the new object
         counter = 1
-        For Each con In m_ListLoadOldAcc
+        For Each pagePath In m_ListLoadOldAcc
 
             lpszobjectname = m_kernel.AddObjectNoDlgDim0("LMIFRAME")
-            Dim ifrm As KernManage.CKernelManage = New KernManage.CKernelManage()
-            Dim frm As OBJIFrame = ifrm.GetManageObjectFromName(m_kernel, lpszobjectname)
+            Dim kernelManage As KernManage.CKernelManage = New KernManage.CKernelManage()
+            Dim frm As OBJIFrame = kernelManage.GetManageObjectFromName(m_kernel, lpszobjectname)
 
             If frm Is Nothing Then
                 inActivate = False
                 m_kernel.UndoStart()
                 Return False
             End If
-            frm.m_src = con
+            frm.m_src = pagePath
             ' Collection is 1-based; canvas k was created for the k-th queued page, so the order
             ' of m_ListLoadOldAcc pairs each page with its section.
-            Dim can As CLMObject = colAccNew(counter)
+            Dim can As CLMObject = newCanvases(counter)
             counter += 1
 
-            Dim acc As CLMObject
-            m_kernel.GetObjectFromName(lpszobjectname, acc)
+            Dim frameObject As CLMObject
+            m_kernel.GetObjectFromName(lpszobjectname, frameObject)
             can.AddChild(lpszobjectname)
-            acc.x = 0
-            acc.w = can.w
-            acc.y = 0
-            acc.h = can.h
+            frameObject.x = 0
+            frameObject.w = can.w
+            frameObject.y = 0
+            frameObject.h = can.h
 
 
             m_kernel.ReflectSizeChange(lpszobjectname)
@@ -106,8 +106,8 @@ Public Class OBJAccordion
 
         inActivate = False
 
-        m_kernel.SetEditVisibleStateToObject(m_ListNewAcc(1), 0)
-        selectTab(m_ListNewAcc(1))
+        m_kernel.SetEditVisibleStateToObject(newSectionNames(1), 0)
+        selectTab(newSectionNames(1))
 
         m_kernel.RaiseEventObjectMoved(-1)
 
@@ -266,7 +266,7 @@ Public Class OBJAccordion
                 If str.Contains(".\") And str.ToLower().Contains(".pag") Then
 
                     str = m_kernel.FileToAbsolutePath(str)
-                    m_ListLoadOldAcc.Add(str,,,)
+                    m_ListLoadOldAcc.Add(str)
                 End If
                 m_code &= str & vbCrLf
             Next
