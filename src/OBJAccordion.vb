@@ -332,7 +332,7 @@ Public Class OBJAccordion
 
     Public Overrides Sub Draw(graf As Graphics, xi As Integer, yi As Integer, wi As Integer, hi As Integer)
 
-        Dim H As Double
+        Dim opacity As Double
         Dim bg As Object
         Dim count As Integer = m_objectwrp.ChildCount()
         ' Header height grows with text size. Example: size 8 gives (8 + 1) * 3 = 27, plus 1 pixel
@@ -360,22 +360,22 @@ Public Class OBJAccordion
         p = New Pen(Color.Gray)
         Dim el As Integer = 5
 
-        a = H * 255
-        m_kernel.FindColorInPalette(m_accSettings(3), H, r, g, b, a)
-        a = H * 255
+        a = opacity * 255
+        m_kernel.FindColorInPalette(m_accSettings(3), opacity, r, g, b, a)
+        a = opacity * 255
 
         colB1 = Color.FromArgb(a, r, g, b)
-        m_kernel.FindColorInPalette(m_accSettings(4), H, r, g, b, a)
-        a = H * 255
+        m_kernel.FindColorInPalette(m_accSettings(4), opacity, r, g, b, a)
+        a = opacity * 255
         colB2 = Color.FromArgb(a, r, g, b)
 
         bg = GetBrush(m_accSettings(8), colB1, colB2, 0, 0, m_width, tabHeight)
 
-        m_kernel.FindColorInPalette(m_accSettings(1), H, r, g, b, a)
-        a = H * 255
+        m_kernel.FindColorInPalette(m_accSettings(1), opacity, r, g, b, a)
+        a = opacity * 255
         colB1 = Color.FromArgb(a, r, g, b)
-        m_kernel.FindColorInPalette(m_accSettings(2), H, r, g, b, a)
-        a = H * 255
+        m_kernel.FindColorInPalette(m_accSettings(2), opacity, r, g, b, a)
+        a = opacity * 255
         colB2 = Color.FromArgb(a, r, g, b)
 
         br = GetBrush(m_accSettings(7), colB1, colB2, 0, 0, m_width, tabHeight)
@@ -434,7 +434,7 @@ Public Class OBJAccordion
         graf.DrawImage(m_bmpThumbnail, 0, 0, wi, hi)
     End Sub
     Public Function ExportDrawToFile(backtrans As Boolean, action As String, addon As String) As String
-        Dim Transparency As Double
+        Dim opacity As Double
         Dim tabHeight As Integer
         Dim bmp As Bitmap
         Dim bg As Brush
@@ -458,36 +458,36 @@ Public Class OBJAccordion
         fileN = ExportCreateFilename(filename & addon)
 
         Dim gr As Graphics = Graphics.FromImage(bmp)
-        m_kernel.FindColorInPalette(action, Transparency, g, r, b, al)
-        al = Transparency * 255
+        m_kernel.FindColorInPalette(action, opacity, r, g, b, al)
+        al = opacity * 255
         If addon = "hover" Then
 
-            m_kernel.FindColorInPalette(m_accSettings(5), Transparency, g, r, b, al)
-            al = Transparency * 255
-            col1 = Color.FromArgb(al, g, r, b)
-            m_kernel.FindColorInPalette(m_accSettings(6), Transparency, g, r, b, al)
-            al = Transparency * 255
+            m_kernel.FindColorInPalette(m_accSettings(5), opacity, r, g, b, al)
+            al = opacity * 255
+            col1 = Color.FromArgb(al, r, g, b)
+            m_kernel.FindColorInPalette(m_accSettings(6), opacity, r, g, b, al)
+            al = opacity * 255
 
-            col2 = Color.FromArgb(al, g, r, b)
+            col2 = Color.FromArgb(al, r, g, b)
             br = GetBrush(m_accSettings(9), col1, col2, 0, 0, m_width, tabHeight + 5)
             gr.FillRectangle(br, 0, 0, m_width, 400)
         ElseIf addon = "active" Then
-            m_kernel.FindColorInPalette(m_accSettings(3), Transparency, g, r, b, al)
-            al = Transparency * 255
-            col1 = Color.FromArgb(al, g, r, b)
-            m_kernel.FindColorInPalette(m_accSettings(4), Transparency, g, r, b, al)
-            al = Transparency * 255
-            col2 = Color.FromArgb(al, g, r, b)
+            m_kernel.FindColorInPalette(m_accSettings(3), opacity, r, g, b, al)
+            al = opacity * 255
+            col1 = Color.FromArgb(al, r, g, b)
+            m_kernel.FindColorInPalette(m_accSettings(4), opacity, r, g, b, al)
+            al = opacity * 255
+            col2 = Color.FromArgb(al, r, g, b)
             br = GetBrush(m_accSettings(8), col1, col2, 0, 0, m_width, tabHeight + 5)
             gr.FillRectangle(br, 0, 0, m_width, 400)
 
         ElseIf addon = "passive" Then
-            m_kernel.FindColorInPalette(m_accSettings(1), Transparency, g, r, b, al)
-            al = Transparency * 255
-            col1 = Color.FromArgb(al, g, r, b)
-            m_kernel.FindColorInPalette(m_accSettings(2), Transparency, g, r, b, al)
-            al = Transparency * 255
-            col2 = Color.FromArgb(al, g, r, b)
+            m_kernel.FindColorInPalette(m_accSettings(1), opacity, r, g, b, al)
+            al = opacity * 255
+            col1 = Color.FromArgb(al, r, g, b)
+            m_kernel.FindColorInPalette(m_accSettings(2), opacity, r, g, b, al)
+            al = opacity * 255
+            col2 = Color.FromArgb(al, r, g, b)
             br = GetBrush(m_accSettings(7), col1, col2, 0, 0, m_width, tabHeight + 5)
             gr.FillRectangle(br, 0, 0, m_width, 400)
         End If
@@ -518,13 +518,13 @@ Public Class OBJAccordion
     End Function
 
     Public Function Export2DImageToFile(action As String, suffix As String) As String
-        Dim fillA As Double
+        Dim opacity As Double
         Dim filename As String = ""
         Dim a As Integer
         Dim transp As Boolean
         Dim r, g, b, al As Integer
-        m_kernel.FindColorInPalette(action, fillA, r, g, b, al)
-        a = fillA * 255
+        m_kernel.FindColorInPalette(action, opacity, r, g, b, al)
+        a = opacity * 255
         transp = False
         If (a < 255) Then
             transp = True
