@@ -333,7 +333,7 @@ Public Class OBJAccordion
     Public Overrides Sub Draw(graf As Graphics, xi As Integer, yi As Integer, wi As Integer, hi As Integer)
 
         Dim opacity As Double
-        Dim bg As Object
+        Dim bg As Brush
         Dim count As Integer = m_objectwrp.ChildCount()
         ' Header height grows with text size. Example: size 8 gives (8 + 1) * 3 = 27, plus 1 pixel
         ' of border per header.
@@ -348,7 +348,7 @@ Public Class OBJAccordion
         ' The body gets what remains below all headers, minus 3 for the outline.
         m_height = m_objectwrp.h - (count * (tabHeight + 1)) - 3
         Dim i As Integer
-        Dim br As Object
+        Dim br As Brush
         Dim p As Pen
         Dim r2 As Integer = 3
         Dim selectedTab As Integer

@@ -267,7 +267,7 @@ Partial Public Class TabAccordion
         ' This is the inverse of FillLogfontStruct: -(-16 * 72 / 96) = 12 pt. A fraction such as
         ' 11.25 is rounded when it is stored in the Long tSize. It replaces the size just read
         ' from settings(0).
-        tSize = CStr(-(Clf.lfHeight * 72 / LogPixelsY))
+        tSize = -(Clf.lfHeight * 72 / LogPixelsY)
 
         FillCanvasTab()
 
@@ -331,7 +331,7 @@ Partial Public Class TabAccordion
 
         ' ChooseFontStr has updated Clf, so the point size is recomputed from its height, for
         ' example -16 at 96 pixels per inch gives 12.
-        tSize = CStr(-(Clf.lfHeight * 72 / LogPixelsY))
+        tSize = -(Clf.lfHeight * 72 / LogPixelsY)
 
         UpdateObject()
     End Sub
