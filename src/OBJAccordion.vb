@@ -358,7 +358,6 @@ Public Class OBJAccordion
 
         fnt = m_clf.CreateFont()
         p = New Pen(Color.Gray)
-        Dim el As Integer = 5
 
         a = opacity * 255
         m_kernel.FindColorInPalette(m_accSettings(3), opacity, r, g, b, a)
@@ -437,15 +436,11 @@ Public Class OBJAccordion
         Dim opacity As Double
         Dim tabHeight As Integer
         Dim bmp As Bitmap
-        Dim bg As Brush
         Dim br As Brush
         Dim col1 As Color
         Dim col2 As Color
-        Dim filename As String = ""
         col1 = New Color()
         col2 = New Color()
-        Dim width As Integer = m_objectwrp.w
-        Dim height As Integer = m_objectwrp.h
         tabHeight = (m_tSize + 1) * 3
         ' One header strip per state; the 400-pixel fills below are clipped to the bitmap height.
         bmp = New Bitmap(m_width, tabHeight + 10, Imaging.PixelFormat.Format32bppArgb)
@@ -455,7 +450,7 @@ Public Class OBJAccordion
         Dim g As Integer
         Dim b As Integer
         Dim al As Integer
-        fileN = ExportCreateFilename(filename & addon)
+        fileN = ExportCreateFilename(addon)
 
         Dim gr As Graphics = Graphics.FromImage(bmp)
         m_kernel.FindColorInPalette(action, opacity, r, g, b, al)
@@ -519,7 +514,6 @@ Public Class OBJAccordion
 
     Public Function Export2DImageToFile(action As String, suffix As String) As String
         Dim opacity As Double
-        Dim filename As String = ""
         Dim a As Integer
         Dim transp As Boolean
         Dim r, g, b, al As Integer
@@ -569,8 +563,6 @@ Public Class OBJAccordion
     ''' written.
     ''' </summary>
     Public Overrides Function ExportHTMLLayoutObjectPre(fio As KernFileIO.KernFileIO, strFrameStart As String, strFrameEnd As String, alt As String, userid As String, ByRef tab As Integer) As Boolean
-        Dim strReturn As String = ""
-        Dim titl As String = ""
         parseCode()
 
         fio.WriteString("<div id='" & userid & "'>")
@@ -752,13 +744,11 @@ Public Class OBJAccordion
         Dim count As Integer = m_objectwrp.ChildCount()
         Dim tabHeight As Integer = (m_tSize + 1) * 3
         Dim total As Integer = count * (tabHeight + 1) + 2
-        Dim H As Integer = m_objectwrp.h - total + -1
+        Dim H As Integer = m_objectwrp.h - total - 1
 
-        Dim can As OBJCanvas = Nothing
         Dim names As String() = Nothing
         Dim name As String
         m_objectwrp.GetChildsName(names)
-        Dim manCanvas As CKernelManage = New CKernelManage()
         For i As Integer = 0 To names.Length - 1
             name = names(i)
             Dim o As CLMObject
@@ -949,14 +939,11 @@ Public Class OBJAccordion
         ' Padding goes inside the canvas rule, just before its closing brace.
         strCSSObj = strCSSObj.Replace("}", GetPaddingCSSString() & "}")
 
-        Dim onmore As String = ""
         If m_objectwrp.ChildCount() = 0 Then
             strCSSObj = strCSSObj.Replace("}", bgcol & "}")
-            strCSSObj = strCSSObj & onmore
             obj.BaseExportCSSObject(fio, strCSSObj, strCSSFrame, userid, zindex, visible, x, y, w, h)
             Return True
         End If
-        strCSSObj = strCSSObj & onmore
         obj.BaseExportCSSObject(fio, strCSSObj, strCSSFrame, userid, zindex, visible, x, y, w, h)
 
         ' The Alpha layer carries the background colour under the content held in the NoAlpha
@@ -990,7 +977,6 @@ Public Class OBJAccordion
             End If
         Next
         Dim class1 As String
-        Dim class2 As String
 
         class1 = "object-is-container"
         If m_kernel.isjQueryMobileVersion() Then
