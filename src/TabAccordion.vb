@@ -278,7 +278,6 @@ Partial Public Class TabAccordion
         Dim aChildName As String()
         Dim sectionLength As Integer = m_titles.Count
         Dim lf As LOGFONT = New LOGFONT
-        Dim i As Integer = 0
         FillLogfontStruct(lf)
         ' With no titles, m_code keeps its old value, but the drawing is still recalculated.
         If sectionLength > 0 Then
@@ -368,13 +367,13 @@ Partial Public Class TabAccordion
         ' is reflected.
         m_kernel.ReflectSizeChange(m_objwrp.objectname)
     End Sub
-    Private Sub activelibcol_SettingChanged() Handles activestartlibcol.SettingChanged
+    Private Sub activestartlibcol_SettingChanged() Handles activestartlibcol.SettingChanged
         If Not m_blnInitDone Then
             Return
         End If
         UpdateObject()
     End Sub
-    Private Sub passivelibcol_SettingChanged() Handles passivestartlibcol.SettingChanged
+    Private Sub passivestartlibcol_SettingChanged() Handles passivestartlibcol.SettingChanged
         If Not m_blnInitDone Then
             Return
         End If
@@ -574,7 +573,7 @@ Partial Public Class TabAccordion
         End If
     End Sub
 
-    Private Sub UcLibBodyGradientColor1_SettingChanged() Handles UcLibBackgroundColor1.SettingChanged
+    Private Sub UcLibBackgroundColor1_SettingChanged() Handles UcLibBackgroundColor1.SettingChanged
         If Not m_blnInitDone Then
             Return
         End If
@@ -590,7 +589,7 @@ Partial Public Class TabAccordion
         m_kernel.ReflectPropertyChange(canvas.ObjectName)
         m_kernel.RaiseEventObjectMoved()
     End Sub
-    Private Sub UcLibBodyGradientColor2_SettingChanged() Handles UcLibBackgroundColor2.SettingChanged
+    Private Sub UcLibBackgroundColor2_SettingChanged() Handles UcLibBackgroundColor2.SettingChanged
         If Not m_blnInitDone Then
             Return
         End If
