@@ -309,14 +309,14 @@ Public Class OBJAccordion
 
     Public Sub CalculateDraw()
         parseCode()
-        Dim temp As Integer
+        Dim titleWidth As Integer
         Dim H As Integer = m_objectwrp.h
         Dim neededWidth As Integer = 0
         Dim fnt As Font = m_clf.CreateFont()
         For i As Integer = 0 To m_titles.Count - 1
-            temp = TextRenderer.MeasureText(m_titles(i), fnt).Width
-            If temp > neededWidth Then
-                neededWidth = temp
+            titleWidth = TextRenderer.MeasureText(m_titles(i), fnt).Width
+            If titleWidth > neededWidth Then
+                neededWidth = titleWidth
             End If
         Next
         fnt.Dispose()
@@ -350,7 +350,7 @@ Public Class OBJAccordion
         Dim i As Integer
         Dim br As Brush
         Dim p As Pen
-        Dim r2 As Integer = 3
+        Dim radius As Integer = 3
         Dim selectedTab As Integer
         added = 0
 
@@ -383,7 +383,7 @@ Public Class OBJAccordion
         ' The first pass outlines each header; the second fills it inset by 1 pixel, with the
         ' active colours for the selected section and the passive colours for the rest.
         For i = 1 To count
-            AddRoundRect(gr, xi, yi + added, wi - 2, (tabHeight + 1), r2)
+            AddRoundRect(gr, xi, yi + added, wi - 2, (tabHeight + 1), radius)
             graf.DrawPath(p, gr)
             added = added + tabHeight + 1
         Next
@@ -394,7 +394,7 @@ Public Class OBJAccordion
         For i = 1 To count
             gr.Dispose()
             gr = New Drawing2D.GraphicsPath()
-            AddRoundRect(gr, xi + 1, yi + added + 1, wi - 3, tabHeight, r2)
+            AddRoundRect(gr, xi + 1, yi + added + 1, wi - 3, tabHeight, radius)
 
             If (i - 1 = selectedTab) Then
                 graf.FillPath(bg, gr)
@@ -408,7 +408,7 @@ Public Class OBJAccordion
 
         gr.Dispose()
         gr = New Drawing2D.GraphicsPath()
-        AddRoundRect(gr, xi, yi + added, wi - 2, m_height + 2, r2)
+        AddRoundRect(gr, xi, yi + added, wi - 2, m_height + 2, radius)
         graf.DrawPath(p, gr)
 
         ' Vertically centres the text in the header. Example: 27 / 4 + 1 = 7.75, stored as 8 in
